@@ -21,18 +21,19 @@ Public Class JobTests
     <Fact>
     Public Sub BaseStationRunningSeesTheStandInWhileItRuns()
         Using d As New Driver()
-            ' The stand-in runs as a child of a shell that reaps it once it is stopped.
+            ' The stand-in runs as a child of a shell that reaps it once it is stopped: Mono names a
+            ' child of its own after the command that started it.
             Dim host As Process = Process.Start(New ProcessStartInfo("sh", "-c ""sh '" & Path.Combine(Stubs, "BaseStation.sh") & "' & echo $!; wait""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim pid As Integer = CInt(host.StandardOutput.ReadLine())
             Try
-                Dim seen As Boolean = False
+                ' Wait until the shell has become the stand-in before the form looks.
                 For i As Integer = 1 To 50
-                    seen = d.Form.BaseStationRunning()
-                    If seen Then Exit For
+                    If File.ReadAllText("/proc/" & pid & "/comm").Trim() = "BaseStation" Then Exit For
                     Threading.Thread.Sleep(100)
                 Next
-                Assert.True(seen)
+                Assert.True(d.Form.BaseStationRunning())
             Finally
-                Process.GetProcessById(CInt(host.StandardOutput.ReadLine())).Kill()
+                Process.GetProcessById(pid).Kill()
                 host.WaitForExit()
             End Try
             Assert.False(d.Form.BaseStationRunning())
