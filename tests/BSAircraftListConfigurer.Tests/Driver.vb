@@ -69,10 +69,11 @@ Friend NotInheritable Class Driver
         Ctl(Of Button)(button).PerformClick()
     End Sub
 
-    ' Chooses an installation type, if one is named, and reads the file through Select INI File.
+    ' Chooses an installation type, if one is named, and reads the file through Select INI File,
+    ' first going to its folder: Mono's dialog refuses a file while the folder it shows is gone.
     Public Sub Open(ByVal path As String, ByVal installOption As String, ByVal ParamArray answers() As Object)
         If installOption IsNot Nothing Then Ctl(Of RadioButton)(installOption).Checked = True
-        Click("SelectINIFile", New Object() {path}.Concat(answers).ToArray())
+        Click("SelectINIFile", New Object() {IO.Path.GetDirectoryName(path), path}.Concat(answers).ToArray())
     End Sub
 
     ' Clicks a field in the Aircraft List Fields, which selects it and toggles its check.
