@@ -1660,9 +1660,13 @@ Public Class BS_ALCFormMain
         ProcessList = System.Diagnostics.Process.GetProcesses
         For Each MyProcess As Process In ProcessList
             'Name comparison done in uppercase to be compatible with all OSs
-            If UCase(MyProcess.ProcessName) = BASESTATIONPROCESS Then
-                Return True
-            End If
+            Try
+                If UCase(MyProcess.ProcessName) = BASESTATIONPROCESS Then
+                    Return True
+                End If
+            Catch eError1 As InvalidOperationException
+                ' The process ended while the list was read, so it is not BaseStation
+            End Try
         Next
 
         Return False
