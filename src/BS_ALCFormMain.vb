@@ -1498,8 +1498,9 @@ Public Class BS_ALCFormMain
             End If
 
         Else
-            ' Being unchecked. Hide the column
-            ALCDataGridView1.Columns(DataGridColumnIndex).Visible = False
+            ' Being unchecked. Hide the column, if any: a field read as shown at position 0 or above
+            ' MAXCOLUMNS was checked but given no grid column
+            If DataGridColumnIndex <> -1 Then ALCDataGridView1.Columns(DataGridColumnIndex).Visible = False
             ' The grid column is hidden rather than removed, so checking the item again brings it
             ' back at its old display position and width. Save counts only visible columns.
             AircraftColumns(AircraftColumnIndex).Show = False

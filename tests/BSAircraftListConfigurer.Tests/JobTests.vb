@@ -87,6 +87,13 @@ Public Class JobTests
             d.Toggle("Callsign")
             Assert.Equal(SampleColumns.Concat({"Flag"}), d.Shown())
         End Using
+        ' Owner read as shown at position 0 is checked but has no column; unchecking it clears the check.
+        Using d As New Driver()
+            d.Open(Place(Sample().Select(Function(l) l.Replace("15=1,8,", "15=1,0,"))), "NonStdOption")
+            d.Toggle("Owner")
+            Assert.DoesNotContain("Owner", d.Checked())
+            Assert.Equal(SampleColumns.Take(7), d.Shown())
+        End Using
     End Sub
 
     <Fact>
