@@ -33,7 +33,7 @@ Partial Class BS_ALCFormMain
         Me.SelectINIFile = New System.Windows.Forms.Button()
         Me.InputFile = New System.Windows.Forms.Label()
         Me.Instructions1 = New System.Windows.Forms.Label()
-        Me.ListBox = New System.Windows.Forms.Label()
+        Me.ListBoxLabel = New System.Windows.Forms.Label()
         Me.DataGridLabel = New System.Windows.Forms.Label()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.NonStdOption = New System.Windows.Forms.RadioButton()
@@ -132,15 +132,15 @@ Partial Class BS_ALCFormMain
         Me.Instructions1.TabIndex = 7
         Me.Instructions1.Text = "Instruction 1"
         '
-        'ListBox
+        'ListBoxLabel
         '
-        Me.ListBox.AutoSize = True
-        Me.ListBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ListBox.Location = New System.Drawing.Point(12, 7)
-        Me.ListBox.Name = "ListBox"
-        Me.ListBox.Size = New System.Drawing.Size(132, 16)
-        Me.ListBox.TabIndex = 8
-        Me.ListBox.Text = "Aircraft List Fields"
+        Me.ListBoxLabel.AutoSize = True
+        Me.ListBoxLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ListBoxLabel.Location = New System.Drawing.Point(12, 7)
+        Me.ListBoxLabel.Name = "ListBoxLabel"
+        Me.ListBoxLabel.Size = New System.Drawing.Size(132, 16)
+        Me.ListBoxLabel.TabIndex = 8
+        Me.ListBoxLabel.Text = "Aircraft List Fields"
         '
         'DataGridLabel
         '
@@ -202,7 +202,7 @@ Partial Class BS_ALCFormMain
         Me.ClientSize = New System.Drawing.Size(870, 520)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.DataGridLabel)
-        Me.Controls.Add(Me.ListBox)
+        Me.Controls.Add(Me.ListBoxLabel)
         Me.Controls.Add(Me.Instructions1)
         Me.Controls.Add(Me.InputFile)
         Me.Controls.Add(Me.SelectINIFile)
@@ -232,7 +232,7 @@ Partial Class BS_ALCFormMain
     Friend WithEvents SelectINIFile As System.Windows.Forms.Button
     Friend WithEvents InputFile As System.Windows.Forms.Label
     Friend WithEvents Instructions1 As System.Windows.Forms.Label
-    Friend WithEvents ListBox As System.Windows.Forms.Label
+    Friend WithEvents ListBoxLabel As System.Windows.Forms.Label
     Friend WithEvents DataGridLabel As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents VistaOption As System.Windows.Forms.RadioButton
