@@ -574,7 +574,7 @@ Public Class BS_ALCFormMain
         Dim dt1 As DateTime
         Dim dt2 As String
 
-        Dim COL_ERROR As String
+        Dim SavedMessage As String
 
         ' Used to count the actual number of columns displayed in the aircraft list
         Dim NumColumnsDisplayed As Short
@@ -820,10 +820,10 @@ Public Class BS_ALCFormMain
         My.Settings.Save()
 
 
-        COL_ERROR = InputFile.Text & " updated." & vbCrLf & "Exit this application and you can then restart Basestation"
+        SavedMessage = InputFile.Text & " updated." & vbCrLf & "Exit this application and you can then restart Basestation"
 
         ' Finish off
-        MsgBox(COL_ERROR, MsgBoxStyle.OkOnly, "BS Aircraft List Configurer")
+        MsgBox(SavedMessage, MsgBoxStyle.OkOnly, "BS Aircraft List Configurer")
 
     End Sub
     '***************************************************************************************************
