@@ -983,7 +983,7 @@ Public Class BS_ALCFormMain
 
                 ' Process DataBits Array
                 Dim EqPosition As Short = 0
-                Dim DataBytes As String = CStr(0)
+                Dim DataBytes As String = ""
 
                 Try
                     ' InStr is 1-based. For "17=1" EqPosition is 3, so the index is Left(..., 2) =
@@ -1545,7 +1545,7 @@ Public Class BS_ALCFormMain
             ' Get every column name for each
             If ALCDataGridView1.Columns(i).HeaderText = AircraftColumns(AircraftIndex).Description Then
                 ' Return index to Aircraft datagrid field
-                Return CShort(i)
+                Return i
             End If
         Next i
 
